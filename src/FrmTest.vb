@@ -75,7 +75,7 @@ Public Class FrmTest
             ' The counter wraps to 0 after 99 and indexes the 100 slots of UG_hist. The first
             ' sample goes to slot 1.
             If MeasCnt > 99 Then MeasCnt = 0
-            TestErg = KennLinienSchreiber.KLS_M1.Bef_PulsMeas(TestData.UDsoll, TestData.UGvsoll)
+            TestErg = KLS_M1.Bef_PulsMeas(TestData.UDsoll, TestData.UGvsoll)
             ' With Speedtest checked, only the measurement and the period log run. No display and
             ' no statistics are updated.
             If CB_SpeedTest.Checked = False Then
@@ -232,23 +232,23 @@ Public Class FrmTest
 
     Private Sub CB_VGstatic_CheckedChanged(sender As Object, e As EventArgs) Handles CB_VGstatic.CheckedChanged
         If CB_VGstatic.Checked = True Then
-            KennLinienSchreiber.KLS_M1.Bef_SetVGstatic(1)
+            KLS_M1.Bef_SetVGstatic(1)
         Else
-            KennLinienSchreiber.KLS_M1.Bef_SetVGstatic(0)
+            KLS_M1.Bef_SetVGstatic(0)
         End If
     End Sub
     Private Sub TrackBar_PulsWidth_Scroll(sender As Object, e As EventArgs) Handles TrackBar_PulsWidth.Scroll
         PulsWidth = TrackBar_PulsWidth.Value
         ' The slider runs 2..50, so the pulse width is 200..5000 us.
         TB_PulsWidth.Text = Format(PulsWidth * 100, "#### us")
-        KennLinienSchreiber.KLS_M1.Bef_SetPulsWidth(PulsWidth * 100)
+        KLS_M1.Bef_SetPulsWidth(PulsWidth * 100)
     End Sub
 
     Private Sub CB_VDstatic_CheckedChanged(sender As Object, e As EventArgs) Handles CB_VDstatic.CheckedChanged
         If CB_VDstatic.Checked = True Then
-            KennLinienSchreiber.KLS_M1.Bef_SetVDstatic(1)
+            KLS_M1.Bef_SetVDstatic(1)
         Else
-            KennLinienSchreiber.KLS_M1.Bef_SetVDstatic(0)
+            KLS_M1.Bef_SetVDstatic(0)
         End If
     End Sub
 
@@ -261,27 +261,27 @@ Public Class FrmTest
 
     Private Sub NumericUpDown1_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UGvRange.ValueChanged
         '0-3.6V   1 => -/+ 12V 2 => +/- 24V
-        KennLinienSchreiber.KLS_M1.Bef_SetUGvVoltageRange(Convert.ToInt16(NUD_UGvRange.Value))
+        KLS_M1.Bef_SetUGvVoltageRange(Convert.ToInt16(NUD_UGvRange.Value))
     End Sub
 
     Private Sub NUD_UGMeasRange_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UGMeasRange.ValueChanged
         '0-2.048V @2.. 0-4.096V @4 ... 0-1.024V @1 ... 0- 512mV @0
-        KennLinienSchreiber.KLS_M1.Bef_SetUGMeasRange(Convert.ToInt16(NUD_UGMeasRange.Value))
+        KLS_M1.Bef_SetUGMeasRange(Convert.ToInt16(NUD_UGMeasRange.Value))
     End Sub
 
     Private Sub NUD_RG_ValueChanged(sender As Object, e As EventArgs) Handles NUD_RG.ValueChanged
-        KennLinienSchreiber.KLS_M1.Bef_SetRG(Convert.ToInt16(NUD_RG.Value))
+        KLS_M1.Bef_SetRG(Convert.ToInt16(NUD_RG.Value))
     End Sub
 
     Private Sub NUD_RS_ValueChanged(sender As Object, e As EventArgs) Handles NUD_RS.ValueChanged
-        KennLinienSchreiber.KLS_M1.Bef_SetRs(Convert.ToInt16(NUD_RS.Value))
+        KLS_M1.Bef_SetRs(Convert.ToInt16(NUD_RS.Value))
     End Sub
 
     Private Sub NUD_UDRange_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UDRange.ValueChanged
         ' Setting Value in code does not raise Scroll. TestData.UDsoll and TB_UDsoll keep their
         ' previous value until the slider is moved.
         TBa_UDsoll.Value = 0
-        KennLinienSchreiber.KLS_M1.Bef_SetUDVoltageRange(Convert.ToInt16(NUD_UDRange.Value))
+        KLS_M1.Bef_SetUDVoltageRange(Convert.ToInt16(NUD_UDRange.Value))
     End Sub
 
 End Class

@@ -117,7 +117,7 @@ Module Measurements
 
     Public Sub Measurement_NJFET(ByRef NPNTRSErg As GlobalDefinitions.Class_DUTErg)
 
-        KennLinienSchreiber.FRM_Measurement.Visible = True
+        FRM_Measurement.Visible = True
 
         'variablen
         Dim PktNr As Int16 = 0
@@ -177,8 +177,8 @@ Module Measurements
         System.Threading.Thread.Sleep(1000)
 
 
-        If KennLinienSchreiber.FRM_Measurement.Visible = True Then
-            KennLinienSchreiber.FRM_Measurement.Visible = False
+        If FRM_Measurement.Visible = True Then
+            FRM_Measurement.Visible = False
 
         End If
 
@@ -191,8 +191,8 @@ Module Measurements
             PktNr = 0
 
             'UGs anzeigen
-            If KennLinienSchreiber.FRM_Measurement.Visible = True Then
-                KennLinienSchreiber.FRM_Measurement.TB_Ugs.Text = Format(UGAkt, "#0.000")
+            If FRM_Measurement.Visible = True Then
+                FRM_Measurement.TB_Ugs.Text = Format(UGAkt, "#0.000")
             End If
 
             Do
@@ -218,12 +218,12 @@ Module Measurements
                 NPNTRSErg.UGv(ParaNr, PktNr) = NpnSign * KLSErg.UGv
 
 
-                If KennLinienSchreiber.FRM_Measurement.Visible = True Then
-                    KennLinienSchreiber.FRM_Measurement.TB_Uds.Text = Format(KLSErg.UD, "#0.000V")
-                    KennLinienSchreiber.FRM_Measurement.TB_Id.Text = Format(KLSErg.URS / KLSErg.RS * 1000, "###0.000mA")
-                    KennLinienSchreiber.FRM_Measurement.TB_Ugs.Text = Format((KLSErg.UG - KLSErg.URS) * 1000, "#000mV")
-                    KennLinienSchreiber.FRM_Measurement.TB_Wait.Text = Format(WaitMS, "###0ms")
-                    KennLinienSchreiber.FRM_Measurement.Refresh()
+                If FRM_Measurement.Visible = True Then
+                    FRM_Measurement.TB_Uds.Text = Format(KLSErg.UD, "#0.000V")
+                    FRM_Measurement.TB_Id.Text = Format(KLSErg.URS / KLSErg.RS * 1000, "###0.000mA")
+                    FRM_Measurement.TB_Ugs.Text = Format((KLSErg.UG - KLSErg.URS) * 1000, "#000mV")
+                    FRM_Measurement.TB_Wait.Text = Format(WaitMS, "###0ms")
+                    FRM_Measurement.Refresh()
                 End If
                 ' After this step the curve ends past UDmax, when drain current exceeds ISmax,
                 ' when gate current (UGv-UG)/RG exceeds IGmax, or when UDAkt is exactly 0.
@@ -238,7 +238,7 @@ Module Measurements
             NPNTRSErg.ParaAnz = ParaNr
         Loop Until UGAkt > NPNTRSErg.UGmax
 
-        KennLinienSchreiber.FRM_Measurement.Visible = False
+        FRM_Measurement.Visible = False
 
         ' Berechnete Werte
         NPNTRSErg.CalcStandard()
