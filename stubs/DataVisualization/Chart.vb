@@ -28,8 +28,34 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Left
     End Enum
 
-    Public Class NamedCollection(Of T As INamed)
+    ' A collection that tells its chart when it changes, so that the chart repaints.
+    Public Class ChangingCollection(Of T)
         Inherits Collection(Of T)
+        Friend Changed As Action
+
+        Protected Overrides Sub InsertItem(ByVal Index As Integer, ByVal Item As T)
+            MyBase.InsertItem(Index, Item)
+            Changed?.Invoke()
+        End Sub
+
+        Protected Overrides Sub SetItem(ByVal Index As Integer, ByVal Item As T)
+            MyBase.SetItem(Index, Item)
+            Changed?.Invoke()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal Index As Integer)
+            MyBase.RemoveItem(Index)
+            Changed?.Invoke()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            Changed?.Invoke()
+        End Sub
+    End Class
+
+    Public Class NamedCollection(Of T As INamed)
+        Inherits ChangingCollection(Of T)
 
         Default Public Overloads ReadOnly Property Item(ByVal Name As String) As T
             Get
@@ -132,14 +158,22 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             SetValueXY(X, Y)
         End Sub
 
+        Friend Owner As DataPointCollection
+
         Public Sub SetValueXY(ByVal X As Object, ByVal ParamArray Y As Object())
             XValue = CDbl(X)
             YValues = Y.Select(Function(v) CDbl(v)).ToArray()
+            Owner?.Changed?.Invoke()
         End Sub
     End Class
 
     Public Class DataPointCollection
-        Inherits Collection(Of DataPoint)
+        Inherits ChangingCollection(Of DataPoint)
+
+        Protected Overrides Sub InsertItem(ByVal Index As Integer, ByVal Item As DataPoint)
+            Item.Owner = Me
+            MyBase.InsertItem(Index, Item)
+        End Sub
 
         Public Function AddXY(ByVal X As Object, ByVal ParamArray Y As Object()) As Integer
             Dim P As New DataPoint
@@ -162,6 +196,11 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Class SeriesCollection
         Inherits NamedCollection(Of Series)
+
+        Protected Overrides Sub InsertItem(ByVal Index As Integer, ByVal Item As Series)
+            Item.Points.Changed = Changed
+            MyBase.InsertItem(Index, Item)
+        End Sub
 
         Public Overloads Function Add(ByVal Name As String) As Series
             Dim S As New Series With {.Name = Name}
@@ -215,6 +254,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         Public Sub New()
             Printing = New PrintingManager(Me)
+            Series.Changed = AddressOf Invalidate
             DoubleBuffered = True
             BackColor = Color.White
         End Sub
@@ -237,7 +277,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Dim Area As ChartArea = ChartAreas(0)
             Dim F As Font = Font
             Dim Shown = Series.ToList()
-            Dim LegendH As Integer = If(Legends.Count > 0, (Shown.Count + 1) \ 2 * (F.Height + 2) + 4, 0)
+            Dim LegendH As Integer = If(Legends.Count > 0, ((Shown.Count + 1) \ 2) * (F.Height + 2) + 4, 0)
             Dim Plot As New Rectangle(F.Height + 52, 8, Width - F.Height - 68, Height - 2 * F.Height - 28 - LegendH)
             If Plot.Width < 10 Or Plot.Height < 10 Then Return
 
