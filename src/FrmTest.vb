@@ -41,7 +41,7 @@ Public Class FrmTest
     Dim StopWatchMain As New Stopwatch
     Dim LoopTime As Long
 
-    Private Sub FrmTest_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FrmTest_Load(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         MeasCnt = 0
         Uce_hist.Clear()
@@ -49,13 +49,12 @@ Public Class FrmTest
         Id_hist.Clear()
         Ib_hist.Clear()
         LoopTime = 100
-        ' Load has not returned yet, so the form is shown and messages are pumped here; otherwise
-        ' the window would stay hidden while the loop runs.
+        ' Runs once the form is shown (in Load the window would stay hidden while the loop runs);
+        ' messages are pumped here.
         Me.Visible = True
         Application.DoEvents()
         StopWatchMain.Start()
-        ' This call blocks until the form is hidden, so the whole test runs inside the Load
-        ' handler.
+        ' This call blocks until the form is hidden, so the whole test runs inside this handler.
         FRMTest_Main()
 
     End Sub

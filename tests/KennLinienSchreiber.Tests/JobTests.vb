@@ -232,6 +232,9 @@ Public Class JobTests
                                   End Sub
                T.Start()
                Form.Visible = True
+               Do While Form.Visible
+                   System.Windows.Forms.Application.DoEvents()
+               Loop
            End Sub)
         Assert.Equal("5.000", Readings("TB_UDsoll"))
         Assert.InRange(CDbl(Readings("TB_UD_ADC")), 4.9, 5.1)
