@@ -195,26 +195,20 @@ Public Class RuleTests
                                 F.TB_StepOffset.Text, F.NUD_StepCount.Value.ToString(), F.NUD_XOffset.Value.ToString(Globalization.CultureInfo.InvariantCulture),
                                 F.NUD_Ptot.Value.ToString()}
                     End Function
-        Dim Stored = Ui(Function()
-                            Forms.ClassicRecorder.Visible = True
-                            Dim R = Shown(Forms.ClassicRecorder)
-                            Forms.ClassicRecorder.Close()
-                            Return R
-                        End Function)
-        Assert.Equal({"N-FET (UG-Stufen)", "2V", "5mA", "500mV", "-1", "3", "1.5", "500"}, Stored)
+        Dim Restored = Function() Ui(Function()
+                                         Forms.ClassicRecorder.Visible = True
+                                         Dim R = Shown(Forms.ClassicRecorder)
+                                         Forms.ClassicRecorder.Close()
+                                         Return R
+                                     End Function)
+        Assert.Equal({"N-FET (UG-Stufen)", "2V", "5mA", "500mV", "-1", "3", "1.5", "500"}, Restored())
 
         S.CR_Profiles = ""
         S.CR_DeviceType = 0
         S.CR_XScale = "5V"
         S.CR_XOffset = "2,5"
         S.CR_StepCount = 7
-        Dim Legacy = Ui(Function()
-                            Forms.ClassicRecorder.Visible = True
-                            Dim R = Shown(Forms.ClassicRecorder)
-                            Forms.ClassicRecorder.Close()
-                            Return R
-                        End Function)
-        Assert.Equal({"NPN Transistor", "5V", "1mA", "10uA", "0", "7", "2.5", "500"}, Legacy)
+        Assert.Equal({"NPN Transistor", "5V", "1mA", "10uA", "0", "7", "2.5", "500"}, Restored())
     End Sub
 
 End Class
