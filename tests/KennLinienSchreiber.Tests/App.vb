@@ -125,7 +125,7 @@ Friend Module App
     End Function
 
     Friend Function TempDir() As String
-        Dim D As String = Path.Combine(Path.GetTempPath(), "kls-tests-" & Guid.NewGuid().ToString("N"))
+        Dim D As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "kls-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(D)
         Return D
     End Function
