@@ -128,7 +128,8 @@ Module Card
     ' commands when their argument ends (at a space, a line end or the next "!").
     Private Sub Serve()
         Dim Buf(255) As Byte
-        Dim Cmd As Char = Nothing
+        Dim Cmd As Char = Nothing      ' the set command whose argument is being read
+        Dim Bang As Boolean            ' a "!" came and its letter not yet
         Dim Arg As New StringBuilder
         Do
             Dim N As Integer = read(Master, Buf, New IntPtr(Buf.Length)).ToInt32()
@@ -136,33 +137,28 @@ Module Card
                 Thread.Sleep(10)
                 Continue Do
             End If
-            For i As Integer = 0 To N - 1
-                Dim C As Char = ChrW(Buf(i))
-                If Cmd <> Nothing AndAlso (C = "!"c Or C = " "c Or C = vbLf Or C = vbCr) Then
-                    SyncLock Socket
+            SyncLock Socket
+                For i As Integer = 0 To N - 1
+                    Dim C As Char = ChrW(Buf(i))
+                    If Cmd <> Nothing AndAlso (C = "!"c Or C = " "c Or C = vbLf Or C = vbCr) Then
                         Execute(Cmd, Arg.ToString())
-                    End SyncLock
-                    Cmd = Nothing
-                    Arg.Clear()
-                End If
-                If C = "!"c Then
-                    Cmd = ChrW(0)
-                ElseIf Cmd = ChrW(0) Then
-                    Cmd = C
-                    If "?dgvsrbzPS".Contains(C) Then
-                        SyncLock Socket
-                            Execute(Cmd, "")
-                        End SyncLock
                         Cmd = Nothing
+                        Arg.Clear()
                     End If
-                ElseIf Cmd <> Nothing Then
-                    Arg.Append(C)
-                End If
-            Next
+                    If C = "!"c Then
+                        Bang = True
+                    ElseIf Bang Then
+                        Bang = False
+                        If "?dgvsrbzPS".Contains(C) Then Execute(C, "") Else Cmd = C
+                    ElseIf Cmd <> Nothing Then
+                        Arg.Append(C)
+                    End If
+                Next
+            End SyncLock
         Loop
     End Sub
 
-    Friend Sub Execute(ByVal Cmd As Char, ByVal Arg As String)
+    Private Sub Execute(ByVal Cmd As Char, ByVal Arg As String)
         Select Case Cmd
             Case "?"c : Send(">")
             Case "D"c : SetUD = Millivolts(Arg)

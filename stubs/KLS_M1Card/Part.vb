@@ -20,19 +20,15 @@ Public Class Part
     ' Words: the part's name, then name=value for its parameters, for example "npn beta=150".
     Public Shared Function Parse(ByVal Words As String()) As Part
         Dim R As New Part With {.Kind = Words(0).ToLowerInvariant()}
-        Select Case R.Kind
-            Case "none", "diode"
-            Case "npn", "pnp"
-                R.P("is") = 1.0E-14
-            Case "njfet", "pjfet", "nmos", "pmos"
-            Case Else
-                Throw New ArgumentException("unknown part " & Words(0) & " (none, diode, npn, pnp, njfet, pjfet, nmos, pmos)")
-        End Select
-        If R.Kind.StartsWith("p") Then
+        Dim Mirrored As New Dictionary(Of String, String) From {{"pnp", "npn"}, {"pjfet", "njfet"}, {"pmos", "nmos"}}
+        If Mirrored.ContainsKey(R.Kind) Then
             R.Sign = -1
-            R.Kind = "n" & R.Kind.Substring(1)
+            R.Kind = Mirrored(R.Kind)
         End If
-        If R.Kind = "nnp" Then R.Kind = "npn"
+        If Not {"none", "diode", "npn", "njfet", "nmos"}.Contains(R.Kind) Then
+            Throw New ArgumentException("unknown part " & Words(0) & " (none, diode, npn, pnp, njfet, pjfet, nmos, pmos)")
+        End If
+        If R.Kind = "npn" Then R.P("is") = 1.0E-14
         For Each W In Words.Skip(1)
             Dim KV = W.Split("="c)
             If KV.Length <> 2 OrElse Not R.P.ContainsKey(KV(0).ToLowerInvariant()) Then Throw New ArgumentException("unknown parameter " & W)

@@ -285,6 +285,8 @@ Public Class JobTests
         Assert.InRange(Curves(2).Points.Last().YValues(0), 3.5, 5)
         Assert.Equal("Bereit", Ui(Function() Forms.ClassicRecorder.LB_Status.Text))
         Ui(Sub() Forms.ClassicRecorder.Close())
+        ' Read back from the user settings file, as the next start does.
+        Global.KennLinienSchreiber.My.MySettings.Default.Reload()
         Assert.Contains("D0C0:", Global.KennLinienSchreiber.My.MySettings.Default.CR_Profiles)
         Assert.Contains("StepCount=3", Global.KennLinienSchreiber.My.MySettings.Default.CR_Profiles)
     End Sub
