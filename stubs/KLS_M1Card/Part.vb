@@ -66,7 +66,7 @@ Public Class Part
                 IC = P("is") * (Expo(Vce / (P("n") * Vt)) - 1)
             Case "npn"
                 IB = P("is") / P("beta") * (Expo(Vbe / Vt) - 1)
-                IC = P("beta") * Math.Max(IB, 0) * (1 + Math.Max(Vce, 0) / P("va")) * (1 - Expo(-Vce / (2 * Vt)))
+                IC = P("beta") * Math.Max(IB, 0) * (1 + Math.Max(Vce, 0) / P("va")) * (1 - Expo(-Math.Max(Vce, 0) / (2 * Vt)))
             Case "njfet"
                 IB = P("is") * (Expo(Vbe / Vt) - 1)
                 Dim K As Double = P("idss") / (P("vp") * P("vp"))
