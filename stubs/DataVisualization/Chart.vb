@@ -99,7 +99,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         End Function
 
         Public Function ValueToPixelPosition(ByVal Value As Double) As Double
-            Return PixLo + (Scale(Value) - Lo) / (Hi - Lo) * (PixHi - PixLo)
+            Return ScaledToPixel(Scale(Value))
+        End Function
+
+        ' A value already on the axis' (possibly logarithmic) scale, as Ticks gives it.
+        Friend Function ScaledToPixel(ByVal V As Double) As Double
+            Return PixLo + (V - Lo) / (Hi - Lo) * (PixHi - PixLo)
         End Function
 
         ' The range from Minimum / Maximum where set, else from the data.
@@ -286,13 +291,13 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
             Dim GridPen As New Pen(Color.Gainsboro)
             For Each V In Area.AxisX.Ticks()
-                Dim Px = CSng(Plot.Left + (V - Area.AxisX.Lo) / (Area.AxisX.Hi - Area.AxisX.Lo) * Plot.Width)
+                Dim Px = CSng(Area.AxisX.ScaledToPixel(V))
                 G.DrawLine(GridPen, Px, Plot.Top, Px, Plot.Bottom)
                 Dim T = Area.AxisX.Label(V)
                 G.DrawString(T, F, Brushes.Black, Px - G.MeasureString(T, F).Width / 2, Plot.Bottom + 2)
             Next
             For Each V In Area.AxisY.Ticks()
-                Dim Py = CSng(Plot.Bottom - (V - Area.AxisY.Lo) / (Area.AxisY.Hi - Area.AxisY.Lo) * Plot.Height)
+                Dim Py = CSng(Area.AxisY.ScaledToPixel(V))
                 G.DrawLine(GridPen, Plot.Left, Py, Plot.Right, Py)
                 Dim T = Area.AxisY.Label(V)
                 G.DrawString(T, F, Brushes.Black, Plot.Left - G.MeasureString(T, F).Width - 2, Py - F.Height / 2)
