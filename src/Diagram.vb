@@ -271,11 +271,11 @@ Module Diagram
         V = 0.0#
 
         ' Steps the base current by 1e-6 until the interpolated collector current at half of UDmax
-        ' reaches ISmax. The loop has no other exit, so ISmax must be reachable from the data.
+        ' reaches ISmax, or the base current itself reaches ISmax when the data never get there.
         Do
             V = V + 0.000001
             Ibtemp = ERG.InterpolIDfUceIb(ERG.UDmax / 2.0, V, "linear")
-        Loop Until Math.Abs(Ibtemp) >= ERG.ISmax
+        Loop Until Math.Abs(Ibtemp) >= ERG.ISmax Or V >= ERG.ISmax
 
         ' Adds a 10% margin. Muster 8 then gives seven curves at 1/8 to 7/8 of it: a found 1 mA
         ' gives VDuMi 1.1 mA and curves every 0.1375 mA.
@@ -414,15 +414,15 @@ Module Diagram
             DeltaBe = 0.0#
             ' Steps the base voltage up by 1 mV until the collector current passes
             ' ISmax/10^Aufloesung, then on until it passes ISmax; 101 samples are spread between
-            ' the two points. Both loops end only when their threshold is passed.
+            ' the two points. Both loops also end once the base voltage passes the card's UGv range.
             Do
                 DeltaBe += 0.001
-            Loop Until ERG.InterpolIDfUdsUgs(V, DeltaBe, "linear") > ERG.ISmax / (10 ^ Aufloesung)
+            Loop Until ERG.InterpolIDfUdsUgs(V, DeltaBe, "linear") > ERG.ISmax / (10 ^ Aufloesung) Or DeltaBe > CalUGvRangeR1
 
             BeTemp = DeltaBe
             Do
                 DeltaBe += 0.001
-            Loop Until ERG.InterpolIDfUdsUgs(V, DeltaBe, "linear") > ERG.ISmax
+            Loop Until ERG.InterpolIDfUdsUgs(V, DeltaBe, "linear") > ERG.ISmax Or DeltaBe > CalUGvRangeR1
 
             Dim EndeBe As Double = DeltaBe
 
