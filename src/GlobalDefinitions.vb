@@ -193,7 +193,7 @@ Module GlobalDefinitions
                 If Type = "spline" Then
                     ' Only rows whose sweep reached above half the requested UCE take part, which
                     ' bounds the extrapolation. For UDSi = 10 a row needs a point above 5.
-                    If UCEnt.Count > 5 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 5 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         SKUBEI = CubicSpline.InterpolateAkima(UCEnt, UBEnt)
                         SKICI = CubicSpline.InterpolateAkima(UCEnt, ICnt)
                         UCEs10mt.Add(SKUBEI.Interpolate(UDSi))
@@ -201,7 +201,7 @@ Module GlobalDefinitions
                     End If
                 End If
                 If Type = "linear" Then
-                    If UCEnt.Count > 2 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 2 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         LineUBEI = LinearSpline.Interpolate(UCEnt, UBEnt)
                         LineICI = LinearSpline.Interpolate(UCEnt, ICnt)
                         UCEs10mt.Add(LineUBEI.Interpolate(UDSi))
@@ -267,7 +267,7 @@ Module GlobalDefinitions
                 Next
 
                 If Type = "spline" Then
-                    If UCEnt.Count > 5 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 5 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         SKUBEI = CubicSpline.InterpolateAkima(UCEnt, UBEnt)
                         SKICI = CubicSpline.InterpolateAkima(UCEnt, ICnt)
                         UCEs10mt.Add(SKUBEI.Interpolate(UDSi))
@@ -275,7 +275,7 @@ Module GlobalDefinitions
                     End If
                 End If
                 If Type = "linear" Then
-                    If UCEnt.Count > 2 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 2 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         LineUBEI = LinearSpline.Interpolate(UCEnt, UBEnt)
                         LineICI = LinearSpline.Interpolate(UCEnt, ICnt)
                         UCEs10mt.Add(LineUBEI.Interpolate(UDSi))
@@ -341,7 +341,7 @@ Module GlobalDefinitions
                 Next
 
                 If Type = "spline" Then
-                    If UCEnt.Count > 5 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 5 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         SKUBEI = CubicSpline.InterpolateAkima(UCEnt, UBEnt)
                         SKICI = CubicSpline.InterpolateAkima(UCEnt, ICnt)
                         UCEs10mt.Add(SKUBEI.Interpolate(UDSi))
@@ -349,7 +349,7 @@ Module GlobalDefinitions
                     End If
                 End If
                 If Type = "linear" Then
-                    If UCEnt.Count > 2 And UCEnt.Max > UDSi * 0.5 Then
+                    If UCEnt.Count > 2 AndAlso UCEnt.Max > UDSi * 0.5 Then
                         LineUBEI = LinearSpline.Interpolate(UCEnt, UBEnt)
                         LineICI = LinearSpline.Interpolate(UCEnt, ICnt)
                         UCEs10mt.Add(LineUBEI.Interpolate(UDSi))

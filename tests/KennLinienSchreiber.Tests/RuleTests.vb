@@ -88,6 +88,9 @@ Public Class RuleTests
         Assert.Equal(0.65, D.InterpolUbefUceIc(5, 0.002625, "spline"), 9)
         Assert.Equal(0.62, D.DataUBEMin(), 9)
         Assert.Equal(0.72, D.DataUBEMax(), 9)
+        ' A row without points takes no part.
+        D.DatPktAnz(1) = 0
+        Assert.Equal(0.002625, D.InterpolIDfUceIb(5, 0.000025, "linear"), 9)
     End Sub
 
     <Fact>
