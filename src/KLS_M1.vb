@@ -337,6 +337,8 @@ Module KLS_M1
             sUDTemp = sUD.Remove(0, index + 1)
             If DUTErg.UDVoltageRange = 1 Then
                 UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.0007324
+            ElseIf DUTErg.UDVoltageRange = 2 Then
+                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.007324
             Else
                 UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.00007324
             End If

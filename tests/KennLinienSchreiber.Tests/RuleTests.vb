@@ -31,7 +31,7 @@ Public Class RuleTests
     <Fact>
     Public Sub RangeCommands_ClampOutOfRangeValues_StaticReadsDecodeTheirRange()
         Start("none")
-        Dim RS, RG, UD0, UD1 As Double
+        Dim RS, RG, UD0, UD1, UD2 As Double
         Ui(Sub()
                CalData.Clear()
                KLS_M1.Bef_SetRs(0)
@@ -42,11 +42,14 @@ Public Class RuleTests
                UD0 = KLS_M1.Bef_StatMeas(3, 0).UD
                KLS_M1.Bef_SetUDVoltageRange(1)
                UD1 = KLS_M1.Bef_StatMeas(-15, 0).UD
+               KLS_M1.Bef_SetUDVoltageRange(2)
+               UD2 = KLS_M1.Bef_StatMeas(20, 0).UD
            End Sub)
         Assert.Equal(0.01, RS)
         Assert.Equal(1000000.0, RG)
         Assert.InRange(UD0, 3.037 - 0.0002, 3.037 + 0.0002)
         Assert.InRange(UD1, -15.035 - 0.001, -15.035 + 0.001)
+        Assert.InRange(UD2, 20.105 - 0.01, 20.105 + 0.01)
     End Sub
 
     <Fact>
