@@ -62,7 +62,7 @@ Partial Class Form_MatchInfo
         Me.Label2.Location = New System.Drawing.Point(12, 41)
         Me.Label2.Name = "Label2"
         Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Last index"
+        Me.Label2.Text = "Count"
         '
         'TB_Count
         '

@@ -21,18 +21,21 @@ Module Match
 
         KennLinienSchreiber.OpenFileDialog1.Multiselect = True
         KennLinienSchreiber.OpenFileDialog1.Title = "Select Files for Match"
-        KennLinienSchreiber.OpenFileDialog1.ShowDialog()
+        If KennLinienSchreiber.OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
+            KennLinienSchreiber.OpenFileDialog1.Multiselect = False
+            Return
+        End If
         PathDataFile = KennLinienSchreiber.OpenFileDialog1.FileNames
         KennLinienSchreiber.OpenFileDialog1.Multiselect = False
         ' MaxFiles is the last index into PathDataFile, not the file count.
         MaxFiles = PathDataFile.Length - 1
 
-        ' Only the first file sets Matchtype; with no file chosen, PathDataFile(0) throws.
+        ' Only the first file sets Matchtype.
         DUT.PathDataFile = PathDataFile(0)
         DUT.Load(False)
         Matchtype = DUT.MeasType
         Form_MatchInfo.TB_Type.Text = Matchtype
-        Form_MatchInfo.TB_Count.Text = Str(MaxFiles)
+        Form_MatchInfo.TB_Count.Text = Str(PathDataFile.Length)
 
     End Sub
 
@@ -52,7 +55,7 @@ Module Match
         Idmax = Val(Form_MatchInfo.TB_WP_Imax.Text)
 
         ' create array for match list
-        Dim strMatchList(500) As String
+        Dim strMatchList(MaxFiles) As String
 
         ' The end bound is exclusive, so L1 stops at MaxFiles - 1 and the last file only ever
         ' appears as DUT2. Each L1 writes only its own strMatchList slot.
@@ -94,8 +97,8 @@ Module Match
                                           Dim UDStart As Double
                                           ' Steps of a sixth and a tenth give seven drain voltages
                                           ' and eleven currents in mA, 77 points per pair when the
-                                          ' steps land exactly.
-                                          For UDStart = vdsmin To vdsmax Step (vdsmax - vdsmin) / 6.0#
+                                          ' steps land exactly; equal bounds give one of each.
+                                          For UDStart = vdsmin To vdsmax Step If(vdsmax <> vdsmin, (vdsmax - vdsmin) / 6.0#, 1.0#)
 
                                               Const NumberIDLoops As Int16 = 10
 
@@ -104,7 +107,7 @@ Module Match
 
                                               'ID Schleife
                                               Dim IDStart As Double
-                                              For IDStart = Idmin To Idmax Step (Idmax - Idmin) / NumberIDLoops
+                                              For IDStart = Idmin To Idmax Step If(Idmax <> Idmin, (Idmax - Idmin) / NumberIDLoops, 1.0#)
 
                                                   Dim UGS As Double
                                                   Dim UGSDiff As Double

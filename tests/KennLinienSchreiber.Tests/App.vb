@@ -103,11 +103,11 @@ Friend Module App
     End Sub
 
     ' Waits in the background for a window whose title matches, types Text into it and presses
-    ' Return; Answered tells whether the window came.
-    Friend Function AnswerDialog(ByVal Title As String, Optional ByVal Text As String = "") As Process
+    ' Key; Answered tells whether the window came.
+    Friend Function AnswerDialog(ByVal Title As String, Optional ByVal Text As String = "", Optional ByVal Key As String = "Return") As Process
         Dim Typing As String = If(Text = "", "", "xdotool type --delay 5 -- '" & Text.Replace("'", "'\''") & "'; ")
         Dim Script As String = "for i in $(seq 1 300); do if xdotool search --name '" & Title & "' >/dev/null; then sleep 1; " &
-                               Typing & "xdotool key Return; exit 0; fi; sleep 0.2; done; exit 1"
+                               Typing & "xdotool key " & Key & "; exit 0; fi; sleep 0.2; done; exit 1"
         Return Process.Start(New ProcessStartInfo("bash", "-c """ & Script.Replace("""", "\""") & """") With {.UseShellExecute = False})
     End Function
 

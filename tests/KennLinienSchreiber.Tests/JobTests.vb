@@ -184,11 +184,14 @@ Public Class JobTests
     Public Sub AnalyseGroup_ListsTheBestPartnerOfEachPart()
         Dim Files = {NpnFile(1, 200), NpnFile(2, 260), NpnFile(3, 210)}
         Ui(Sub() Main.AnalyseGroupToolStripMenuItem.PerformClick())
-        Dim Answer = AnswerDialog("Select Files for Match", String.Join(" ", Files.Select(Function(F) """" & F & """")))
+        Dim Answer = AnswerDialog("Select Files for Match", Key:="Escape")
+        Ui(Sub() Forms.Form_MatchInfo.But_Select.PerformClick())
+        Assert.True(Answered(Answer))
+        Answer = AnswerDialog("Select Files for Match", String.Join(" ", Files.Select(Function(F) """" & F & """")))
         Ui(Sub() Forms.Form_MatchInfo.But_Select.PerformClick())
         Assert.True(Answered(Answer))
         Assert.Equal("NPN Transistor", Ui(Function() Forms.Form_MatchInfo.TB_Type.Text))
-        Assert.Equal("2", Ui(Function() Forms.Form_MatchInfo.TB_Count.Text.Trim()))
+        Assert.Equal("3", Ui(Function() Forms.Form_MatchInfo.TB_Count.Text.Trim()))
         Ui(Sub()
                Forms.Form_MatchInfo.TB_SelectVbBeta.Value = 4
                Forms.Form_MatchInfo.TB_WP_Vmin.Text = "2"
@@ -203,6 +206,13 @@ Public Class JobTests
         Assert.StartsWith("DUT1 = 001  DUT2 = 003", Lines(1))
         Assert.StartsWith("DUT1 = 002  DUT2 = 003", Lines(2))
         Assert.Equal(3, Lines.Length)
+        ' One working point, where both ranges are a single value.
+        Ui(Sub()
+               Forms.Form_MatchInfo.TB_WP_Vmax.Text = "2"
+               Forms.Form_MatchInfo.TB_WP_Imax.Text = "1"
+               Forms.Form_MatchInfo.But_Match.PerformClick()
+           End Sub)
+        Assert.StartsWith("DUT1 = 001  DUT2 = 003", Ui(Function() Forms.Form_MatchInfo.TB_MatchLIst.Lines(1)))
     End Sub
 
     <Fact>
