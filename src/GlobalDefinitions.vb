@@ -462,7 +462,7 @@ Module GlobalDefinitions
 
             ' Example: Component "T1" with CompCnt 12 gives the suggested name "T1_00012.KLS".
             KennLinienSchreiber.SaveFileDialog1.FileName = Me.Component & Format(Me.CompCnt, "_00000") & ".KLS"
-            KennLinienSchreiber.SaveFileDialog1.ShowDialog()
+            If KennLinienSchreiber.SaveFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
 
             Filename = KennLinienSchreiber.SaveFileDialog1.FileName
 
@@ -527,7 +527,7 @@ Module GlobalDefinitions
             Dim LoadFileNum As Integer
 
             If WithDialog Then
-                KennLinienSchreiber.OpenFileDialog1.ShowDialog()
+                If KennLinienSchreiber.OpenFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return
                 Me.PathDataFile = KennLinienSchreiber.OpenFileDialog1.FileName
             End If
 

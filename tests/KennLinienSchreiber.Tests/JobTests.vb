@@ -134,6 +134,13 @@ Public Class JobTests
         Assert.Equal({"Diode", "D", "42", "500", "250"}, Lines.Take(5))
         Assert.Equal(DUTErg.DatPktAnz(1).ToString(), Lines(21))
         Assert.Equal(21 + 250 + 250 * 500 * 9, Lines.Length)
+        ' A cancelled dialog writes nothing.
+        File.Delete(F)
+        Dim Answer = AnswerDialog("Save", Key:="Escape")
+        Ui(Sub() Main.But_SaveMeasData.PerformClick())
+        Assert.True(Answered(Answer))
+        Assert.False(File.Exists(F))
+        Assert.False(File.Exists(Ui(Function() Main.SaveFileDialog1.FileName)))
     End Sub
 
     <Fact>
