@@ -65,8 +65,9 @@ Module Measurements
         Dim UDist As Double
 
         ' UDL is at or below zero, so this step is positive; UDL = -5 V with 50 points gives 0.1
-        ' V.
+        ' V. A UDL of zero leaves the single point at 0 V.
         UDist = -1 * UDL / DioErg.MeasPoints
+        If UDist = 0 Then UDist = 1
         Dim ii As Integer
         For UDNeu = UDL To 0.0 Step UDist
 
@@ -89,6 +90,7 @@ Module Measurements
         Next
 
         UDist = UDR / DioErg.MeasPoints
+        If UDist = 0 Then UDist = 1
         Dim j As Integer
         For UDNeu = 0.0 To UDR Step UDist
             PktNr += 1

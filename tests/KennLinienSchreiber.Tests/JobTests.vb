@@ -106,6 +106,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Measure_DiodeWithOneLimitAtZero_SweepsTheOtherSide()
+        Measure("Diode", "diode", "TB_Mess_UDmin=0", "TB_Mess_UDmax=1", "TB_MeasPoints=10")
+        Assert.InRange(DUTErg.UD(1, 1), -0.05, 0.05)
+        Assert.True(DUTErg.UD(1, DUTErg.DatPktAnz(1)) > 0.5)
+        Measure("Diode", "diode", "TB_Mess_UDmin=-1", "TB_Mess_UDmax=0", "TB_MeasPoints=10")
+        Assert.True(DUTErg.UD(1, 1) < -0.5)
+        Assert.InRange(DUTErg.UD(1, DUTErg.DatPktAnz(1)), -0.05, 0.05)
+    End Sub
+
+    <Fact>
     Public Sub Measure_ZDiodeAndDarlingtonRunNothing()
         Measure("Diode", "diode", "TB_Mess_UDmin=-1", "TB_Mess_UDmax=1", "TB_MeasPoints=10")
         Measure("Z-Diode", "diode")
