@@ -185,7 +185,7 @@ Module Measurements
         End If
 
         KennLinienSchreiber.TB_Info_RG.Text = Format(Bef_GetRG, "#0")
-        KennLinienSchreiber.TB_Info_RS.Text = Format(Bef_GetRS, "#0")
+        KennLinienSchreiber.TB_Info_RS.Text = Format(Bef_GetRS, "#0.000")
         Do
 
             UDAkt = NPNTRSErg.UDmin
