@@ -106,7 +106,7 @@ Public Class FrmTest
                 TB_US.Text = Format(TestErg.US * 1000, "#0.000mV")
 
                 TB_Ube.Text = Format(TestErg.UG - TestErg.URS, "###0.0000")
-                If Ube_hist.LongCount > 100 Then
+                If Ube_hist.LongCount >= 100 Then
                     Ube_hist.RemoveAt(0)
                 End If
                 Ube_hist.Add(TestErg.UG - TestErg.URS)
@@ -123,7 +123,7 @@ Public Class FrmTest
                 TB_Ube_sta.Text = Format(Ube_sta, "##0.0000V")
 
                 TB_Uce.Text = Format(TestErg.UD - TestErg.URS, "###0.0000V")
-                If Uce_hist.LongCount > 100 Then
+                If Uce_hist.LongCount >= 100 Then
                     Uce_hist.RemoveAt(0)
                 End If
                 Uce_hist.Add(TestErg.UD - TestErg.URS)
@@ -277,9 +277,10 @@ Public Class FrmTest
     End Sub
 
     Private Sub NUD_UDRange_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UDRange.ValueChanged
-        ' Setting Value in code does not raise Scroll. TestData.UDsoll and TB_UDsoll keep their
-        ' previous value until the slider is moved.
+        ' Setting Value in code does not raise Scroll, so the handler is called to set
+        ' TestData.UDsoll and TB_UDsoll to the slider's 0 as well.
         TBa_UDsoll.Value = 0
+        TrackBar1_Scroll(sender, e)
         KLS_M1.Bef_SetUDVoltageRange(Convert.ToInt16(NUD_UDRange.Value))
     End Sub
 

@@ -255,6 +255,11 @@ Public Class JobTests
                                           For Each Name In {"TB_UDsoll", "TB_UD_ADC", "TB_ADC_UGv", "TB_RGist", "TB_RSist", "TB_Beta", "TB_Ube_avg"}
                                               Readings(Name) = Form.Controls.Find(Name, True)(0).Text
                                           Next
+                                          ' A new range starts the drain voltage again at 0.
+                                          Form.NUD_UDRange.Value = 2
+                                      ElseIf Ticks = 90 Then
+                                          Readings("Range2UDsoll") = Form.TB_UDsoll.Text
+                                          Readings("Range2UD") = Form.TB_UD_ADC.Text
                                           T.Stop()
                                           Form.Visible = False
                                       End If
@@ -272,6 +277,8 @@ Public Class JobTests
         Assert.Equal("1.000", Readings("TB_RSist"))
         Assert.InRange(CDbl(Readings("TB_Beta")), 180, 240)
         Assert.InRange(CDbl(Readings("TB_Ube_avg").TrimEnd("V"c)), 0.6, 0.8)
+        Assert.Equal("0.000", Readings("Range2UDsoll"))
+        Assert.InRange(CDbl(Readings("Range2UD")), -0.1, 0.1)
     End Sub
 
     <Fact>
