@@ -125,14 +125,13 @@ Module Calibration
 
         CalData.UDCalTableLength = CalPktAnz
         For j = 1 To CalPktAnz
-            ' Row 1 holds MRes(j), which is the last of the 20 readings at that point, not the
-            ' mean; row 2 holds the set voltage.
-            CalData.UDCalTable(1, j) = MRes(j).UD
+            ' Row 1 holds the mean of the 20 readings at that point; row 2 holds the set voltage.
+            CalData.UDCalTable(1, j) = CalErg.UD(1, j)
             CalData.UDCalTable(2, j) = UDVal(j)
         Next
         CalData.UGvCalTableLength = CalPktAnz
         For j = 1 To CalPktAnz
-            CalData.UGvCalTable(1, j) = MRes(j).UGv
+            CalData.UGvCalTable(1, j) = CalErg.UGv(1, j)
             CalData.UGvCalTable(2, j) = UGVal(j)
         Next
 
@@ -142,9 +141,9 @@ Module Calibration
             MeasX(j) = CalErg.UDs(1, j)
             MeasY(j) = CalErg.UD(1, j)
         Next
-        ' MeasX(0) and MeasY(0) stay 0.0, so this fit and every later one also include the point
-        ' (0, 0). Item1 is the intercept (offset) and Item2 the slope (gain).
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        ' MeasX(0) and MeasY(0) are never written, so this fit and every later one skip them.
+        ' Item1 is the intercept (offset) and Item2 the slope (gain).
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UDOffsR1 = tup.Item1
         CalData.UDAmpR1 = tup.Item2
@@ -158,7 +157,7 @@ Module Calibration
             MeasX(j) = CalErg.UGs(1, j)
             MeasY(j) = CalErg.UGv(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UGvOffsR1 = tup.Item1
         CalData.UGvAmpR1 = tup.Item2
@@ -216,7 +215,7 @@ Module Calibration
             MeasX(j) = CalErg.UGs(1, j)
             MeasY(j) = CalErg.UG(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UGOffsR1 = tup.Item1
         CalData.UGAmpR1 = tup.Item2
@@ -278,7 +277,7 @@ Module Calibration
             MeasX(j) = CalErg.UDs(1, j)
             MeasY(j) = CalErg.UD(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UDOffsR0 = tup.Item1
         CalData.UDAmpR0 = tup.Item2
@@ -291,7 +290,7 @@ Module Calibration
             MeasX(j) = CalErg.UGs(1, j)
             MeasY(j) = CalErg.UGv(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UGvOffsR0 = tup.Item1
         CalData.UGvAmpR0 = tup.Item2
@@ -335,7 +334,7 @@ Module Calibration
             MeasX(j) = CalErg.UGs(1, j)
             MeasY(j) = CalErg.UG(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UGOffsR0 = tup.Item1
         CalData.UGAmpR0 = tup.Item2
@@ -396,7 +395,7 @@ Module Calibration
             MeasX(j) = CalErg.UDs(1, j)
             MeasY(j) = CalErg.UD(1, j)
         Next
-        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX, MeasY)
+        tup = MathNet.Numerics.LinearRegression.SimpleRegression.Fit(MeasX.Skip(1).ToArray(), MeasY.Skip(1).ToArray())
 
         CalData.UDOffsR2 = tup.Item1
         CalData.UDAmpR2 = tup.Item2
