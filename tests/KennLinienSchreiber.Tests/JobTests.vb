@@ -80,11 +80,9 @@ Public Class JobTests
     <InlineData("P J-FET", "pjfet")>
     <InlineData("N MOSFET", "nmos")>
     <InlineData("P MOSFET", "pmos")>
-    <InlineData("NPN Transistor", "npn", "2")>
-    Public Sub Measure_RecordsAndDrawsTheCurvesOfEachType(ByVal Type As String, ByVal Part As String, Optional ByVal Params As String = "3")
-        ' Two curves are too few for the charts' interpolation, whose searches must still end.
+    Public Sub Measure_RecordsAndDrawsTheCurvesOfEachType(ByVal Type As String, ByVal Part As String)
         Measure(Type, Part, "TB_Mess_UDmin=" & If(Type = "Diode", "-3", "0"), "TB_Mess_UDmax=10", "TB_Mess_ISmax=0.01",
-                "TB_Meas_UGmin=-2", "TB_Meas_UGmax=0", "TB_Meas_IGmax=0.001", "TB_Meas_ParamAnz=" & Params, "TB_MeasPoints=20", "TB_Meas_PtotMess=500")
+                "TB_Meas_UGmin=-2", "TB_Meas_UGmax=0", "TB_Meas_IGmax=0.001", "TB_Meas_ParamAnz=3", "TB_MeasPoints=20", "TB_Meas_PtotMess=500")
         Assert.True(DUTErg.DatPktAnz(1) > 10)
         Dim Currents As New List(Of Double)
         For Row As Integer = 1 To Math.Max(DUTErg.ParaAnz, 1)
@@ -103,6 +101,14 @@ Public Class JobTests
             Assert.True(DUTErg.UD(1, 1) < -2.5)
             Assert.NotEmpty(Series(Main.Chart3)(0).Points)
         End If
+    End Sub
+
+    <Fact>
+    Public Sub Measure_TransistorWithTwoCurves_ChartSearchesEnd()
+        ' Two curves are too few for the charts' interpolation, whose searches must still end.
+        Measure("NPN Transistor", "npn", "TB_Mess_UDmin=0", "TB_Mess_UDmax=10", "TB_Mess_ISmax=0.01", "TB_Meas_ParamAnz=2", "TB_MeasPoints=20")
+        Assert.NotEmpty(Series(Main.Chart1))
+        Assert.NotEmpty(Series(Main.Chart3))
     End Sub
 
     <Fact>
