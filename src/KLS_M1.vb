@@ -336,11 +336,11 @@ Module KLS_M1
             index = sUD.IndexOf("d")
             sUDTemp = sUD.Remove(0, index + 1)
             If DUTErg.UDVoltageRange = 1 Then
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.0007324
+                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR1factor
             ElseIf DUTErg.UDVoltageRange = 2 Then
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.007324
+                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR2factor
             Else
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * 0.00007324
+                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR0factor
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUD :: falsche Daten ohne Index d")
@@ -373,9 +373,9 @@ Module KLS_M1
             If DUTErg.UGMeasRange = 0 Then
                 ' The UG conversion picks its calibration set by UGMeasRange, which must match the
                 ' range sent with !I.
-                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * 0.00007324 / CalData.UGAmpR0 - CalData.UGOffsR0
+                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * Class_CALData.UGR0factor / CalData.UGAmpR0 - CalData.UGOffsR0
             Else
-                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * 0.0007324 / CalData.UGAmpR1 - CalData.UGOffsR1
+                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * Class_CALData.UGR1factor / CalData.UGAmpR1 - CalData.UGOffsR1
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUG :: falsche Daten ohne Index g")
@@ -406,9 +406,9 @@ Module KLS_M1
             index = sUGv.IndexOf("v")
             sUGvTemp = sUGv.Remove(0, index + 1)
             If DUTErg.UGvVoltageRange = 1 Then
-                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * 0.0007324
+                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * Class_CALData.UGvR1factor
             Else
-                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * 0.00007324
+                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * Class_CALData.UGvR0factor
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUGv :: falsche Daten ohne Index v")
@@ -439,7 +439,7 @@ Module KLS_M1
             index = sUS.IndexOf("s")
             sUSTemp = sUS.Remove(0, index + 1)
             ' One count is 0.000000732; URSOffs is subtracted after scaling.
-            US = Int(Microsoft.VisualBasic.Right(sUSTemp, sUSTemp.Length)) * 0.000000732 - CalData.URSOffs
+            US = Int(Microsoft.VisualBasic.Right(sUSTemp, sUSTemp.Length)) * Class_CALData.URSfactor - CalData.URSOffs
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUS :: falsche Daten ohne Index s")
             FRM_Protokoll.AddLine("sUS = " & sUS)
@@ -542,13 +542,13 @@ Module KLS_M1
                 ' Counts scale by ten per range step: range 0 is 0.00007324 V, range 1 is
                 ' 0.0007324 V and range 2 is 0.007324 V. Example: 10000 counts on range 0 give
                 ' 0.7324 V.
-                result.UD = S * 0.0007324
+                result.UD = S * Class_CALData.UDR1factor
             End If
             If DUTErg.UDVoltageRange = 0 Then
-                result.UD = S * 0.00007324
+                result.UD = S * Class_CALData.UDR0factor
             End If
             If DUTErg.UDVoltageRange = 2 Then
-                result.UD = S * 0.007324
+                result.UD = S * Class_CALData.UDR2factor
             End If
 
 
@@ -562,9 +562,9 @@ Module KLS_M1
             If DUTErg.UGMeasRange = 1 Then
                 ' Only UG is corrected with the amplification and offset calibration; UD and UGv
                 ' are returned with the raw scale.
-                result.UG = S * 0.0007324 / CalData.UGAmpR1 - CalData.UGOffsR1
+                result.UG = S * Class_CALData.UGR1factor / CalData.UGAmpR1 - CalData.UGOffsR1
             Else
-                result.UG = S * 0.00007324 / CalData.UGAmpR0 - CalData.UGOffsR0
+                result.UG = S * Class_CALData.UGR0factor / CalData.UGAmpR0 - CalData.UGOffsR0
             End If
 
 
@@ -577,9 +577,9 @@ Module KLS_M1
             If S > 131072.0 Then S = S - 262144.0
             'fenste umwandeln
             If DUTErg.UGvVoltageRange = 1 Then
-                result.UGv = S * 0.0007324
+                result.UGv = S * Class_CALData.UGvR1factor
             Else
-                result.UGv = S * 0.00007324
+                result.UGv = S * Class_CALData.UGvR0factor
             End If
 
 
@@ -590,7 +590,7 @@ Module KLS_M1
             S = highpart + midpart + lowpart
             If S > 131072.0 Then S = S - 262144.0
             'fenste umwandeln
-            result.URS = S * 0.000000732 - CalData.URSOffs
+            result.URS = S * Class_CALData.URSfactor - CalData.URSOffs
 
             'rS vorbereiten
             highpart = (Asc(Mid(sPU, 13, 1)) - 32) * 4096
@@ -616,7 +616,7 @@ Module KLS_M1
             S = highpart + midpart + lowpart
             If S > 131072.0 Then S = S - 262144.0
             'fenste umwandeln
-            result.US = S * 0.00000732 - CalData.USOffsR0
+            result.US = S * Class_CALData.USfactor - CalData.USOffsR0
 
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetAll:: falsche Antwort ohne Index z")
