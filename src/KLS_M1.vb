@@ -336,11 +336,11 @@ Module KLS_M1
             index = sUD.IndexOf("d")
             sUDTemp = sUD.Remove(0, index + 1)
             If DUTErg.UDVoltageRange = 1 Then
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR1factor
+                UD = Int(sUDTemp) * Class_CALData.UDR1factor
             ElseIf DUTErg.UDVoltageRange = 2 Then
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR2factor
+                UD = Int(sUDTemp) * Class_CALData.UDR2factor
             Else
-                UD = Int(Microsoft.VisualBasic.Right(sUDTemp, sUDTemp.Length)) * Class_CALData.UDR0factor
+                UD = Int(sUDTemp) * Class_CALData.UDR0factor
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUD :: falsche Daten ohne Index d")
@@ -373,9 +373,9 @@ Module KLS_M1
             If DUTErg.UGMeasRange = 0 Then
                 ' The UG conversion picks its calibration set by UGMeasRange, which must match the
                 ' range sent with !I.
-                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * Class_CALData.UGR0factor / CalData.UGAmpR0 - CalData.UGOffsR0
+                UG = Int(sUGTemp) * Class_CALData.UGR0factor / CalData.UGAmpR0 - CalData.UGOffsR0
             Else
-                UG = Int(Microsoft.VisualBasic.Right(sUGTemp, sUGTemp.Length)) * Class_CALData.UGR1factor / CalData.UGAmpR1 - CalData.UGOffsR1
+                UG = Int(sUGTemp) * Class_CALData.UGR1factor / CalData.UGAmpR1 - CalData.UGOffsR1
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUG :: falsche Daten ohne Index g")
@@ -406,9 +406,9 @@ Module KLS_M1
             index = sUGv.IndexOf("v")
             sUGvTemp = sUGv.Remove(0, index + 1)
             If DUTErg.UGvVoltageRange = 1 Then
-                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * Class_CALData.UGvR1factor
+                UGv = Int(sUGvTemp) * Class_CALData.UGvR1factor
             Else
-                UGv = Int(Microsoft.VisualBasic.Right(sUGvTemp, sUGvTemp.Length)) * Class_CALData.UGvR0factor
+                UGv = Int(sUGvTemp) * Class_CALData.UGvR0factor
             End If
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUGv :: falsche Daten ohne Index v")
@@ -439,7 +439,7 @@ Module KLS_M1
             index = sUS.IndexOf("s")
             sUSTemp = sUS.Remove(0, index + 1)
             ' One count is 0.000000732; URSOffs is subtracted after scaling.
-            US = Int(Microsoft.VisualBasic.Right(sUSTemp, sUSTemp.Length)) * Class_CALData.URSfactor - CalData.URSOffs
+            US = Int(sUSTemp) * Class_CALData.URSfactor - CalData.URSOffs
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetUS :: falsche Daten ohne Index s")
             FRM_Protokoll.AddLine("sUS = " & sUS)
@@ -469,7 +469,7 @@ Module KLS_M1
             index = sRS.IndexOf("r")
             sRSTemp = sRS.Remove(0, index + 1)
             ' Example: "r+12345" gives 12.345.
-            Rs = Int(Microsoft.VisualBasic.Right(sRSTemp, sRSTemp.Length)) / 1000
+            Rs = Int(sRSTemp) / 1000
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetRS:: falsche Daten ohne Index r")
             FRM_Protokoll.AddLine("sRS = " & sRS)
@@ -499,7 +499,7 @@ Module KLS_M1
             index = sRG.IndexOf("b")
             sRGTemp = sRG.Remove(0, index + 1)
             ' The raw count is returned unscaled.
-            Rg = Int(Microsoft.VisualBasic.Right(sRGTemp, sRGTemp.Length))
+            Rg = Int(sRGTemp)
         Else
             FRM_Protokoll.AddLine("KLSM1::Bef_GetRG:: falsche Daten ohne Index b")
             FRM_Protokoll.AddLine("sRG = " & sRG)
