@@ -11,7 +11,7 @@ Module Measure_BipTrs
         Dim Dstep As Short
         Dim UDVolt As Double
         Dim ICVolt As Double
-        Dim IG As Double
+        Dim UGvPkt As Double
         Dim IB As Double
         Dim RG As Double
         Dim WaitTime As Integer
@@ -103,22 +103,22 @@ Module Measure_BipTrs
 
             ' Base drive is Ube at the low point plus the drop over RG, so RG must be chosen
             ' first. For example, 0.65 V + 100 µA × 9901 Ω ≈ 1.64 V.
-            IG = UBElow + IB * RG 'vorzeichen aktualisieren
+            UGvPkt = UBElow + IB * RG 'vorzeichen aktualisieren
 
             UDVolt = BIPTRSErg.UDmin
-            Istep = (Istep + 1)
+            Istep = Istep + 1
             Dstep = 0
 
             If FRM_Measurement.Visible Then FRM_Measurement.TB_Ig.Text = Format(Pol * IB * 1000, "0.00000mA")
 
             Do  ' Spannungsachse
 
-                Dstep = (Dstep + 1)
+                Dstep = Dstep + 1
                 ' Collector points are spaced quadratically so they crowd near 0 V; the first
                 ' point of each curve is always 0 V.
                 ICVolt = UDVolt * ((Dstep - 1) / BIPTRSErg.MeasPoints) ^ 2
 
-                MeasErg = KLS_M1.Bef_PulsMeas(Pol * ICVolt, Pol * IG)
+                MeasErg = KLS_M1.Bef_PulsMeas(Pol * ICVolt, Pol * UGvPkt)
 
                 BIPTRSErg.UD(Istep, Dstep) = Pol * MeasErg.UD
                 BIPTRSErg.URS(Istep, Dstep) = Pol * MeasErg.URS
@@ -156,7 +156,7 @@ Module Measure_BipTrs
             IB = IB * ISchritt
             BIPTRSErg.ParaAnz = Istep
 
-        Loop Until Math.Abs(IB) > BIPTRSErg.IGmax Or Math.Abs(IG) > 10
+        Loop Until Math.Abs(IB) > BIPTRSErg.IGmax Or Math.Abs(UGvPkt) > 10
 
         FRM_Measurement.Visible = False
 
@@ -223,7 +223,7 @@ Module Measure_BipTrs
             If Math.Abs(UGM) > 20 Then
 
                 UGM = Pol * 0.25
-                Istep = (Istep + 1)
+                Istep = Istep + 1
                 KLS_M1.Bef_SetRG(Istep)
 
                 Application.DoEvents()
@@ -233,10 +233,10 @@ Module Measure_BipTrs
 
             Dim Ur As Double
 
-            Dim Tmep As Integer
+            Dim i As Integer
 
             Ur = 0
-            For Tmep = 1 To 4
+            For i = 1 To 4
                 MeasErg = KLS_M1.Bef_PulsMeas(UDM, UGM)
                 Ur += MeasErg.URS
             Next
@@ -313,7 +313,7 @@ Module Measure_BipTrs
 
         rge = -1
         Do
-            rge = (rge + 1)
+            rge = rge + 1
         Loop Until rge >= 4 Or Math.Abs(Ig) * Rg_val(rge) < 8.0
 
 
@@ -359,7 +359,7 @@ Module Measure_BipTrs
 
         rs_rge = 6
         Do
-            rs_rge = (rs_rge - 1)
+            rs_rge = rs_rge - 1
         Loop Until rs_rge < 1 Or Math.Abs(Ig) * Rs_val(rs_rge) < 0.02
         If rs_rge <> oldrs_rge Then
             oldrs_rge = rs_rge

@@ -10,7 +10,7 @@ Module Measure_PWMOSFET
         Dim Dsteps As Short
         Dim UDStep As Double
         Dim UGstep As Double
-        Dim IG As Double
+        Dim UDPkt As Double
         Dim WaitTime As Integer
         Dim Pol As Short
 
@@ -173,23 +173,23 @@ Module Measure_PWMOSFET
         Do ' Kennlinienparameter
 
             UDStep = MOSFETErg.UDmin
-            Isteps = (Isteps + 1)
+            Isteps = Isteps + 1
             Dsteps = 0
 
             Do ' Spannungsachse
 
-                Dsteps = (Dsteps + 1)
+                Dsteps = Dsteps + 1
                 ' Drain points are spaced quadratically from 0 V, as in the bipolar routine.
-                IG = UDStep * ((Dsteps - 1) / MOSFETErg.MeasPoints) ^ 2
+                UDPkt = UDStep * ((Dsteps - 1) / MOSFETErg.MeasPoints) ^ 2
 
-                MeasErg = KLS_M1.Bef_PulsMeas(Pol * IG, Pol * UGstep)
+                MeasErg = KLS_M1.Bef_PulsMeas(Pol * UDPkt, Pol * UGstep)
 
-                MOSFETErg.UD((Isteps), (Dsteps)) = Pol * MeasErg.UD
-                MOSFETErg.URS((Isteps), (Dsteps)) = Pol * MeasErg.URS
-                MOSFETErg.RS((Isteps), (Dsteps)) = MeasErg.RS
-                MOSFETErg.RG((Isteps), (Dsteps)) = MeasErg.RG
-                MOSFETErg.UG((Isteps), (Dsteps)) = Pol * MeasErg.UG
-                MOSFETErg.UGv((Isteps), (Dsteps)) = Pol * MeasErg.UGv
+                MOSFETErg.UD(Isteps, Dsteps) = Pol * MeasErg.UD
+                MOSFETErg.URS(Isteps, Dsteps) = Pol * MeasErg.URS
+                MOSFETErg.RS(Isteps, Dsteps) = MeasErg.RS
+                MOSFETErg.RG(Isteps, Dsteps) = MeasErg.RG
+                MOSFETErg.UG(Isteps, Dsteps) = Pol * MeasErg.UG
+                MOSFETErg.UGv(Isteps, Dsteps) = Pol * MeasErg.UGv
 
                 ' Wait needed to cool down transistor
                 WaitTime = Math.Abs(MeasErg.URS / MeasErg.RS * MeasErg.UD * MOSFETErg.PulseWidth / 1000000 / (MOSFETErg.PtotMess / 1000) * 1000) - 6

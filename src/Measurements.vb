@@ -117,63 +117,63 @@ Module Measurements
 
     End Sub
 
-    Public Sub Measurement_NJFET(ByRef NPNTRSErg As GlobalDefinitions.Class_DUTErg)
+    Public Sub Measurement_NJFET(ByRef JFETErg As GlobalDefinitions.Class_DUTErg)
 
         FRM_Measurement.Visible = True
 
         'variablen
         Dim PktNr As Int16 = 0
-        Dim UGAkt As Double = NPNTRSErg.UGmin
+        Dim UGAkt As Double = JFETErg.UGmin
         Dim ParaNr As Int16 = 0
         Dim UDAkt As Double = 0.0
         Dim KLSErg As GlobalDefinitions.Struc_KSErg
-        Dim UGDiff As Double
-        Dim NpnSign As Double
+        Dim UDPkt As Double
+        Dim Pol As Double
 
         'Vorzeichen nach Polarität festlegen
-        If NPNTRSErg.MeasType = "N J-FET" Then NpnSign = 1
-        ' Any other MeasType leaves NpnSign at 0, so every pulse drives 0 V and all signed values
+        If JFETErg.MeasType = "N J-FET" Then Pol = 1
+        ' Any other MeasType leaves Pol at 0, so every pulse drives 0 V and all signed values
         ' are stored as 0.
-        If NPNTRSErg.MeasType = "P J-FET" Then NpnSign = -1
+        If JFETErg.MeasType = "P J-FET" Then Pol = -1
 
         'Messbereich nach Grenzwerten festlegen
-        If NPNTRSErg.UGmax <= 2.0 And NPNTRSErg.UGmin > -2.0 Then
+        If JFETErg.UGmax <= 2.0 And JFETErg.UGmin > -2.0 Then
             Bef_SetUGvVoltageRange(0)
             Bef_SetUGMeasRange(0)
         Else
             Bef_SetUGvVoltageRange(1)
             Bef_SetUGMeasRange(1)
         End If
-        If NPNTRSErg.UDmax <= 2.0 And NPNTRSErg.UDmin > -2.0 Then
+        If JFETErg.UDmax <= 2.0 And JFETErg.UDmin > -2.0 Then
             Bef_SetUDVoltageRange(0)
         Else
             Bef_SetUDVoltageRange(1)
         End If
 
         'Strommessbereich festlegen
-        If NPNTRSErg.ISmax > 200.0E-3 Then
+        If JFETErg.ISmax > 200.0E-3 Then
             Bef_SetRs(1)
-        ElseIf NPNTRSErg.ISmax > 20E-3 Then
+        ElseIf JFETErg.ISmax > 20E-3 Then
             Bef_SetRs(2)
-        ElseIf NPNTRSErg.ISmax > 2E-3 Then
+        ElseIf JFETErg.ISmax > 2E-3 Then
             Bef_SetRs(3)
         Else
             Bef_SetRs(4)
         End If
         ' Gate resistor follows decades of IGmax, from 4 above 1 mA down to 0 at 1 µA or less.
-        If NPNTRSErg.IGmax > 1.0E-03 Then
+        If JFETErg.IGmax > 1.0E-03 Then
             Bef_SetRG(4)
-        ElseIf NPNTRSErg.IGmax > 1.0E-04 Then
+        ElseIf JFETErg.IGmax > 1.0E-04 Then
             Bef_SetRG(3)
-        ElseIf NPNTRSErg.IGmax > 1.0E-05 Then
+        ElseIf JFETErg.IGmax > 1.0E-05 Then
             Bef_SetRG(2)
-        ElseIf NPNTRSErg.IGmax > 1.0E-06 Then
+        ElseIf JFETErg.IGmax > 1.0E-06 Then
             Bef_SetRG(1)
         Else
             Bef_SetRG(0)
         End If
 
-        Bef_SetPulsWidth(NPNTRSErg.PulseWidth)
+        Bef_SetPulsWidth(JFETErg.PulseWidth)
 
         System.Windows.Forms.Application.DoEvents()
         System.Threading.Thread.Sleep(1000)
@@ -188,7 +188,7 @@ Module Measurements
         KennLinienSchreiber.TB_Info_RS.Text = Format(Bef_GetRS, "#0.000")
         Do
 
-            UDAkt = NPNTRSErg.UDmin
+            UDAkt = JFETErg.UDmin
             ParaNr += 1
             PktNr = 0
 
@@ -201,23 +201,23 @@ Module Measurements
                 PktNr += 1
                 ' Drain points crowd near 0 V: UDmin 0, UDmax 10 and 10 points raise UDAkt 1 V per
                 ' step and drive 0, 0.01, 0.08, 0.27 ... 10 V.
-                UGDiff = UDAkt * ((PktNr - 1) / NPNTRSErg.MeasPoints) ^ 2
-                KLSErg = Bef_PulsMeas(NpnSign * UGDiff, NpnSign * UGAkt)
+                UDPkt = UDAkt * ((PktNr - 1) / JFETErg.MeasPoints) ^ 2
+                KLSErg = Bef_PulsMeas(Pol * UDPkt, Pol * UGAkt)
 
                 'Locks verhindern
-                Dim WaitMS As Integer = Math.Abs(((KLSErg.URS / KLSErg.RS) * KLSErg.UD * NPNTRSErg.PulseWidth / 1000000.0) / (NPNTRSErg.PtotMess / 1000.0) * 1000) - 6
+                Dim WaitMS As Integer = Math.Abs(((KLSErg.URS / KLSErg.RS) * KLSErg.UD * JFETErg.PulseWidth / 1000000.0) / (JFETErg.PtotMess / 1000.0) * 1000) - 6
 
 
                 If WaitMS > 0 Then System.Threading.Thread.Sleep(WaitMS)
 
-                ' Readings are multiplied back by NpnSign, so P-channel values are stored with the
+                ' Readings are multiplied back by Pol, so P-channel values are stored with the
                 ' sign flipped against the hardware readings; RS and RG stay unsigned.
-                NPNTRSErg.UD(ParaNr, PktNr) = NpnSign * KLSErg.UD
-                NPNTRSErg.URS(ParaNr, PktNr) = NpnSign * KLSErg.URS
-                NPNTRSErg.RS(ParaNr, PktNr) = KLSErg.RS
-                NPNTRSErg.RG(ParaNr, PktNr) = KLSErg.RG
-                NPNTRSErg.UG(ParaNr, PktNr) = NpnSign * KLSErg.UG
-                NPNTRSErg.UGv(ParaNr, PktNr) = NpnSign * KLSErg.UGv
+                JFETErg.UD(ParaNr, PktNr) = Pol * KLSErg.UD
+                JFETErg.URS(ParaNr, PktNr) = Pol * KLSErg.URS
+                JFETErg.RS(ParaNr, PktNr) = KLSErg.RS
+                JFETErg.RG(ParaNr, PktNr) = KLSErg.RG
+                JFETErg.UG(ParaNr, PktNr) = Pol * KLSErg.UG
+                JFETErg.UGv(ParaNr, PktNr) = Pol * KLSErg.UGv
 
 
                 If FRM_Measurement.Visible = True Then
@@ -229,21 +229,21 @@ Module Measurements
                 End If
                 ' After this step the curve ends past UDmax, when drain current exceeds ISmax,
                 ' when gate current (UGv-UG)/RG exceeds IGmax, or when UDAkt is exactly 0.
-                UDAkt += (NPNTRSErg.UDmax - NPNTRSErg.UDmin) / NPNTRSErg.MeasPoints
+                UDAkt += (JFETErg.UDmax - JFETErg.UDmin) / JFETErg.MeasPoints
 
-            Loop Until UDAkt > NPNTRSErg.UDmax Or Math.Abs(KLSErg.URS / KLSErg.RS) > Math.Abs(NPNTRSErg.ISmax) Or Math.Abs((KLSErg.UGv - KLSErg.UG) / KLSErg.RG) > Math.Abs(NPNTRSErg.IGmax) Or UDAkt = 0.0
+            Loop Until UDAkt > JFETErg.UDmax Or Math.Abs(KLSErg.URS / KLSErg.RS) > Math.Abs(JFETErg.ISmax) Or Math.Abs((KLSErg.UGv - KLSErg.UG) / KLSErg.RG) > Math.Abs(JFETErg.IGmax) Or UDAkt = 0.0
 
-            NPNTRSErg.DatPktAnz(ParaNr) = PktNr
+            JFETErg.DatPktAnz(ParaNr) = PktNr
             ' The outer loop runs while UGAkt <= UGmax, giving MeasParameters + 1 curves: UGmin
             ' -2, UGmax 0 and 4 parameters step -2, -1.5, -1, -0.5, 0.
-            UGAkt += (NPNTRSErg.UGmax - NPNTRSErg.UGmin) / NPNTRSErg.MeasParameters
-            NPNTRSErg.ParaAnz = ParaNr
-        Loop Until UGAkt > NPNTRSErg.UGmax
+            UGAkt += (JFETErg.UGmax - JFETErg.UGmin) / JFETErg.MeasParameters
+            JFETErg.ParaAnz = ParaNr
+        Loop Until UGAkt > JFETErg.UGmax
 
         FRM_Measurement.Visible = False
 
         ' Berechnete Werte
-        NPNTRSErg.CalcStandard()
+        JFETErg.CalcStandard()
 
 
         'HW auf Befehl und Meßwerte zurücksetzen
