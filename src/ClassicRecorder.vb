@@ -1214,16 +1214,16 @@ Public Class ClassicRecorder
         Dim iPoint As Integer
         Dim dUG As Double
         Dim dUD As Double
-        Dim dID As Double
-        Dim dIG As Double
+        Dim dUDMeas As Double
+        Dim dIMain As Double
         Dim dStepValue As Double
         Dim MinWait As Integer
-        Dim dUGvOutOfRange As Boolean
+        Dim bUGvOutOfRange As Boolean
 
         S = Chart1.Series(StepNr)
         Dim Pol As Integer = Setting.Pol
         iPoint = 0
-        dUGvOutOfRange = False
+        bUGvOutOfRange = False
         If Setting.Curve <> CurveType.Output Then
             MeasureTransferCurve(StepNr)
             Exit Sub
@@ -1262,7 +1262,7 @@ Public Class ClassicRecorder
                             dUG = Pol * KE.UG + dStepValue * KE.RG
                             ' The overrange flag is taken before clamping. The curve then ends
                             ' before its next point.
-                            If dUG > cUGvMax Then dUGvOutOfRange = True
+                            If dUG > cUGvMax Then bUGvOutOfRange = True
                             dUG = LimitUGv(dUG)
                         Next
                     End If
@@ -1276,7 +1276,7 @@ Public Class ClassicRecorder
 
         'Measure
         For Px As Integer = 0 To Setting.Points
-            If dUGvOutOfRange Then Exit For 'more UG is not possible, curve ends now
+            If bUGvOutOfRange Then Exit For 'more UG is not possible, curve ends now
             If bStopRequest Or bSettingsChanged Then Exit Sub
             If Setting.XMin = 0 Then
                 ' With a zero start, points are spaced quadratically so they crowd near 0 V.
@@ -1290,33 +1290,31 @@ Public Class ClassicRecorder
             ' A non-positive RS or RG would divide by zero. The point is skipped without advancing
             ' iPoint, so the series gets no gap.
             If KE.RS <= 0 Or KE.RG <= 0 Then Continue For
-            ' In this routine dID holds the measured UD voltage (the X value) and dIG ends up as
-            ' the main current (the Y value). The names are kept as they stand.
-            dID = Pol * KE.UD
+            dUDMeas = Pol * KE.UD
             ' The gate/base current through RG is subtracted from the current seen across RS, so
             ' the plotted current excludes the drive current.
-            dIG = Pol * (KE.UGv - KE.UG) / KE.RG
-            dIG = Pol * KE.URS / KE.RS - dIG
+            dIMain = Pol * (KE.UGv - KE.UG) / KE.RG
+            dIMain = Pol * KE.URS / KE.RS - dIMain
             Dim f As Integer = If(Setting.Reverse, -1, 1)
-            PlotPoint(S, iPoint, f * dID, f * dIG * 1000)
+            PlotPoint(S, iPoint, f * dUDMeas, f * dIMain * 1000)
             iPoint += 1
             ' The point that crosses YMax is still plotted before the curve stops.
-            If Math.Abs(dIG) > Setting.YMax Then Exit For
+            If Math.Abs(dIMain) > Setting.YMax Then Exit For
             If Setting.Mode = StepMode.Current And dStepValue > 0 Then
                 'Increase the gate-emitter offset voltage in pace with the constant base current
                 dUG = Pol * KE.UG + dStepValue * KE.RG
-                If dUG > cUGvMax Then dUGvOutOfRange = True
+                If dUG > cUGvMax Then bUGvOutOfRange = True
                 'Limit output voltage below 20V and >=0
                 dUG = LimitUGv(dUG)
                 'Remember the offset of the first point as start for the next run
                 If Px = 0 Then dUGvStart(StepNr) = dUG
             End If
             'Wait time needed after each measure: pulsed power
-            MinWait = CInt(Math.Abs(dIG * KE.UD) * Setting.PulseWidth / 1000000 / (Setting.Ptot / 1000) * 1000) - 6
+            MinWait = CInt(Math.Abs(dIMain * KE.UD) * Setting.PulseWidth / 1000000 / (Setting.Ptot / 1000) * 1000) - 6
             WaitMs(MinWait)
         Next
         'out of range message
-        If dUGvOutOfRange Then
+        If bUGvOutOfRange Then
             S.LegendText = StepLabel(StepValue(StepNr)) & " (Ib nicht erreicht)"
             dUGvStart(StepNr) = 0
         End If
@@ -1337,14 +1335,14 @@ Public Class ClassicRecorder
         Dim dStepValue As Double
         Dim dIBScale As Double
         Dim dRG As Double
-        Dim dMinWait As Integer
-        Dim dUGvOutOfRange As Boolean
+        Dim MinWait As Integer
+        Dim bUGvOutOfRange As Boolean
 
 
         S = Chart1.Series(StepNr)
         Dim Pol As Integer = Setting.Pol
         iPoint = 0
-        dUGvOutOfRange = False
+        bUGvOutOfRange = False
         S.LegendText = StepLabel(StepValue(StepNr))
         dStepValue = Math.Max(-22, Math.Min(22, StepValue(StepNr)))
         dUGvStep = cUBEstart
@@ -1364,7 +1362,7 @@ Public Class ClassicRecorder
                 End If
                 ' Above cUGvMax the curve ends without sending that pulse.
                 If dUG > cUGvMax Then
-                    dUGvOutOfRange = True
+                    bUGvOutOfRange = True
                     Exit For
                 End If
             Else
@@ -1391,11 +1389,11 @@ Public Class ClassicRecorder
             iPoint += 1
             If Math.Abs(dID) > Setting.YMax Then Exit For
             'Wait time needed after each measure: Pulsed power 
-            dMinWait = CInt(Math.Abs(dID * KE.UD) * Setting.PulseWidth / 1000000 / (Setting.Ptot / 1000) * 1000) - 6
-            WaitMs(dMinWait)
+            MinWait = CInt(Math.Abs(dID * KE.UD) * Setting.PulseWidth / 1000000 / (Setting.Ptot / 1000) * 1000) - 6
+            WaitMs(MinWait)
         Next
         'out of range message
-        If dUGvOutOfRange Then
+        If bUGvOutOfRange Then
             S.LegendText = StepLabel(StepValue(StepNr)) & " (Ib nicht erreicht)"
         End If
         'trim the curve because the last bunch of points could have been out of range
