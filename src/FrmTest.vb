@@ -41,7 +41,7 @@ Public Class FrmTest
     Dim StopWatchMain As New Stopwatch
     Dim LoopTime As Long
 
-    Private Sub FrmTest_Load(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub FrmTest_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
 
         MeasCnt = 0
         Uce_hist.Clear()
@@ -205,7 +205,7 @@ Public Class FrmTest
 
     End Sub
 
-    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles TBa_UDsoll.Scroll
+    Private Sub TBa_UDsoll_Scroll(sender As Object, e As EventArgs) Handles TBa_UDsoll.Scroll
         ' The divisor is 100, 10 or 1 for range 0, 1 or 2. For example, a slider value of 120 at
         ' range 1 gives 12 V.
         TestData.UDsoll = (TBa_UDsoll.Value / (10 ^ (2 - NUD_UDRange.Value)))
@@ -251,14 +251,14 @@ Public Class FrmTest
         End If
     End Sub
 
-    Private Sub TBa_UGv_Scroll(sender As Object, e As EventArgs) Handles TBa_UGvSoll.Scroll
+    Private Sub TBa_UGvSoll_Scroll(sender As Object, e As EventArgs) Handles TBa_UGvSoll.Scroll
         ' The slider runs ±250, giving ±25 V in 0.1 V steps.
         TestData.UGvsoll = (TBa_UGvSoll.Value / 10)
         TB_UGvSoll.Text = Format(TestData.UGvsoll, "##0.000")
 
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UGvRange.ValueChanged
+    Private Sub NUD_UGvRange_ValueChanged(sender As Object, e As EventArgs) Handles NUD_UGvRange.ValueChanged
         '0-3.6V   1 => -/+ 12V 2 => +/- 24V
         KLS_M1.Bef_SetUGvVoltageRange(Convert.ToInt16(NUD_UGvRange.Value))
     End Sub
@@ -280,7 +280,7 @@ Public Class FrmTest
         ' Setting Value in code does not raise Scroll, so the handler is called to set
         ' TestData.UDsoll and TB_UDsoll to the slider's 0 as well.
         TBa_UDsoll.Value = 0
-        TrackBar1_Scroll(sender, e)
+        TBa_UDsoll_Scroll(sender, e)
         KLS_M1.Bef_SetUDVoltageRange(Convert.ToInt16(NUD_UDRange.Value))
     End Sub
 
