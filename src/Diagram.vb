@@ -895,7 +895,7 @@ Module Diagram
             For v2 = 0.5 To 6 Step 0.1
                 K = K + 1
                 D.X(K) = v2
-                D.Y(K) = polynomial(1 - 1) + polynomial(2 - 1) * v2 + polynomial(3 - 1) * (v2 ^ 2)
+                D.Y(K) = polynomial(0) + polynomial(1) * v2 + polynomial(2) * (v2 ^ 2)
             Next v2
             D.DatAnz = K
 
@@ -990,7 +990,7 @@ Module Diagram
             For Uds = 2 To 15 Step 0.1
                 K = K + 1
                 D.X(K) = Uds
-                D.Y(K) = polynomial(1 - 1) + polynomial(2 - 1) * Uds + polynomial(3 - 1) * (Uds ^ 2)
+                D.Y(K) = polynomial(0) + polynomial(1) * Uds + polynomial(2) * (Uds ^ 2)
             Next Uds
             D.DatAnz = K
 
