@@ -4,10 +4,6 @@ Imports MathNet.Numerics.Interpolation
 Module GlobalDefinitions
 #Disable Warning BC42105 ' Funktion setzt nicht alle Codepfade einen Wert zurück
 
-#Disable Warning BC42105 ' Funktion setzt nicht alle Codepfade einen Wert zurück
-
-#Disable Warning BC42105 ' Funktion setzt nicht alle Codepfade einen Wert zurück
-
     Public Structure Struc_PortNames
         Public Portname() As String
         Public Portnum() As Short
@@ -1092,6 +1088,4 @@ Module GlobalDefinitions
 
     Public ComConnectedFlg As Boolean
 End Module
-#Enable Warning BC42105 ' Funktion setzt nicht alle Codepfade einen Wert zurück
-
 #Enable Warning BC42105 ' Funktion setzt nicht alle Codepfade einen Wert zurück
