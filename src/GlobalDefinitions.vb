@@ -777,7 +777,6 @@ Module GlobalDefinitions
         ''' </summary>
         Public Sub SortX()
             Dim idx As Integer
-            Dim idy As Integer
             Dim ok As Boolean
             Dim dummx As Double, dummy As Double
 
@@ -788,11 +787,9 @@ Module GlobalDefinitions
                         dummx = X(idx)
                         X(idx) = X(idx - 1)
                         X(idx - 1) = dummx
-                        For idy = 0 To 10
-                            dummy = Y(idx)
-                            Y(idx) = Y(idx - 1)
-                            Y(idx - 1) = dummy
-                        Next
+                        dummy = Y(idx)
+                        Y(idx) = Y(idx - 1)
+                        Y(idx - 1) = dummy
                         ok = False
                     End If
                 Next
