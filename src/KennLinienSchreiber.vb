@@ -101,9 +101,6 @@ Public Class KennLinienSchreiber
     Private Sub But_Calibrate_Click(sender As Object, e As EventArgs) Handles But_Calibrate.Click
 
         Dim UDUGCal As New Class_DUTErg
-        Dim prevcolor As Color
-
-        prevcolor = But_Calibrate.BackColor
 
         But_Calibrate.BackColor = Color.MediumPurple
 
@@ -118,10 +115,6 @@ Public Class KennLinienSchreiber
     Private Sub But_CheckPulseCalibration_Click(sender As Object, e As EventArgs) Handles But_CheckPulseCalibration.Click
 
         Dim UDUGCal As New Class_DUTErg
-
-        Dim prevcolor As Color
-
-        prevcolor = But_CheckPulseCalibration.BackColor
 
         But_CheckPulseCalibration.BackColor = Color.MediumPurple
 
@@ -258,10 +251,6 @@ Public Class KennLinienSchreiber
     End Sub
 
     Private Sub But_SaveMeasData_Click(sender As Object, e As EventArgs) Handles But_SaveMeasData.Click
-
-        Dim prevcolor As Color
-
-        prevcolor = But_SaveMeasData.BackColor
 
         But_SaveMeasData.BackColor = Color.MediumPurple
 
