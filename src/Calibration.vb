@@ -4,7 +4,6 @@ Option Explicit On
 Imports System.Math
 Imports MathNet.Numerics
 Imports System.IO
-Imports SD = System.Diagnostics
 Imports KennLinienSchreiber.GlobalDefinitions
 Imports System.Windows.Forms.DataVisualization.Charting
 
