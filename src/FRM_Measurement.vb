@@ -1,5 +1,6 @@
 ''' <summary>
-''' Shows measurement settings; its controls and layout live in the designer part.
+''' Shows the live values of a running measurement; its controls and layout live in the designer
+''' part.
 ''' </summary>
 Public Class FRM_Measurement
 
