@@ -1,4 +1,4 @@
-' One test a job of ../shared/JOBS.md, through the program's own forms and modules, against the
+' One test for each job of the program, through its own forms and modules, against the
 ' KLS_M1 card stand-in on the real serial path.
 Public Class JobTests
 
